@@ -119,3 +119,28 @@ Public Class ServerTests
         Assert.Contains("Update auf Version 6.05 fehlgeschlagen.", Protokoll())
     End Sub
 End Class
+
+Public Class ServerSuchenTests
+
+    <Theory>
+    <InlineData("KPPPT", "")>
+    <InlineData("NICHTDA", "Es wurde keine KPPPT  Datenbank auf erreichbaren lokalen SQL Servern gefunden. ")>
+    Public Sub K2_Server_suchen_listet_Server_dieses_Computers_mit_Datenbank(db As String, meldung As String)
+        Dim f = Oeffnen()
+        Try
+            f.DBName.Text = db : f.DBBenutzer.Text = "kpp" : f.DBPasswort.Text = "geheim"
+            Using d As New Dialoge()
+                f.Server_suchen.PerformClick()
+                Assert.Equal(meldung, String.Join("", d.Texte.Select(Function(t) t.Split(ChrW(13), ChrW(10))(0))))
+            End Using
+            If meldung = "" Then
+                Assert.Equal({My.Computer.Name & "\SQLEXPRESS"}, f.MeineServer.Items.Cast(Of String))
+                Assert.Equal(My.Computer.Name & "\SQLEXPRESS", f.MeineServer.SelectedItem)
+            Else
+                Assert.Empty(f.MeineServer.Items)
+            End If
+        Finally
+            Schliessen()
+        End Try
+    End Sub
+End Class
