@@ -208,6 +208,11 @@ Module AllgemeineFunktionen
                 gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Ini-Datei " & sFile & " wird ausgelesen...")
                 Dim objINIFile As New INIDatei(sFile)
                 gUrsprungsVersionClient = objINIFile.WertLesen("KPPPT", "VersionFuerUpdate", "", 1024)
+                ' Verbindungsdaten der KPPPT-Datenbank für die Datensicherung
+                gUrsprungsServername = objINIFile.WertLesen("KPPPT", "Server", "", 1024)
+                gSQLDBNAme = objINIFile.WertLesen("KPPPT", "Datenbank", "", 1024)
+                gSQLUser = objINIFile.WertLesen("KPPPT", "Benutzer", "", 1024)
+                gSQLPasswort = objINIFile.WertLesen("KPPPT", "Passwort", "", 1024)
                 ' An empty or missing entry is replaced by fixed text, which the next check
                 ' recognises to demand an update.
                 If gUrsprungsVersionClient = "" Then
@@ -286,6 +291,52 @@ L5:
         VerknuepfungenAnlegen = 2
         Exit Function
     End Function
+    ''' <summary>
+    ''' Aktualisiert das Frontend in gInstallPfad auf Version 6.06 und legt die Verknüpfungen neu an.
+    ''' Erfolg oder Misserfolg richtet sich nur nach den Fehlern dieses Updates.
+    ''' </summary>
+    Public Sub ProgrammUpdate()
+        Dim iFehlerVorher As Integer = gFehler
+        Dim sQuelle As String = New FileInfo(Application.ExecutablePath).DirectoryName & gInstallationsOrdner
+        gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Frontend wird auf Version " & gVersion & " aktualisiert...")
+        If gKeineInidateiVorhanden Then
+            Dim sServer As String = InputBox("Bitte geben Sie den SQL Server an, der die KPPPT-Datenbank enthält (SERVERNAME\INSTANZNAME):", "KPPPT Update")
+            If sServer = "" Then
+                gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Kein Server angegeben, das Frontend wurde nicht aktualisiert.")
+                MsgBox("Ohne Angabe des SQL Servers kann das Frontend nicht aktualisiert werden.")
+                Exit Sub
+            End If
+            gUrsprungsServername = sServer
+            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Server manuell angegeben: " & sServer)
+        End If
+        PruefeOrdner(gInstallPfad, "Installationsordner")
+        DateiKopieren(sQuelle, gInstallPfad, "KPPPT.accde")
+        DateiKopieren(sQuelle, gInstallPfad, "KPPPT.ico")
+        Dim objINIFile As New INIDatei(gInstallPfad & "KPPPT.ini")
+        If gKeineInidateiVorhanden Then objINIFile.WertSchreiben("KPPPT", "Server", gUrsprungsServername)
+        objINIFile.WertSchreiben("KPPPT", "VersionFuerUpdate", gVersion)
+        gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Ini-Datei " & gInstallPfad & "KPPPT.ini: VersionFuerUpdate = " & gVersion & " eingetragen.")
+        Using AccessKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\MSACCESS.EXE")
+            If AccessKey IsNot Nothing Then gAccessPfad = AccessKey.GetValue("")
+        End Using
+        If gAccessPfad = "" Then
+            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Fehler: Der Pfad von MS Access konnte nicht ermittelt werden.")
+            gFehler += 1
+        Else
+            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Pfad von MS Access: " & gAccessPfad)
+        End If
+        VerknuepfungenAnlegen("Desktop")
+        VerknuepfungenAnlegen("Startmenu")
+        If gFehler = iFehlerVorher Then
+            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Das Frontend wurde auf Version " & gVersion & " aktualisiert.")
+            MsgBox("Das KPPPT-Frontend wurde auf Version 6.06 aktualisiert.")
+            Setup.FrontendAktualisieren.Enabled = False
+            Setup.Abbrechen.Text = "Fertig!"
+        Else
+            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Das Update des Frontends ist fehlgeschlagen.")
+            MsgBox("Das Update des KPPPT-Frontends auf Version 6.06 ist fehlgeschlagen. Bitte kontrollieren Sie das Updateprotokoll " & gLogdatei & ".")
+        End If
+    End Sub
     Public Function GetMSAccessInformation() As String
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Suche installierte Access Version")
         GetMSAccessInformation = ""

@@ -18,20 +18,12 @@ Public Class SetupTests
     <Fact>
     Public Sub K6_Abbruch_zeigt_Protokoll_mit_notepad_und_schliesst()
         Dim f = Oeffnen()
-        Dim log As String = Path.GetFileName(gLogdatei.Replace("\", "/"))
         Using d As New Dialoge(DialogResult.Yes)
             f.Abbruch.PerformClick()
             Assert.Equal({"Updateprotokoll ansehen?"}, d.Texte)
         End Using
         Assert.True(f.IsDisposed)
-        Dim p As String = Nothing
-        For i = 1 To 50
-            p = Directory.GetDirectories("/proc").FirstOrDefault(Function(x) IsNumeric(Path.GetFileName(x)) AndAlso File.Exists(x & "/cmdline") AndAlso File.ReadAllText(x & "/cmdline").StartsWith("xmessage" & vbNullChar) AndAlso File.ReadAllText(x & "/cmdline").Contains(log))
-            If p IsNot Nothing Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.NotNull(p)
-        Process.GetProcessById(CInt(Path.GetFileName(p))).Kill()
+        Assert.True(Dialoge.NotepadZeigt(gLogdatei))
     End Sub
 
     <Theory>
