@@ -92,10 +92,20 @@ Public Class SetupTests
         Try
             Using d As New Dialoge()
                 f.FrontendAktualisieren.PerformClick()
+                Assert.Equal({"Das KPPPT-Frontend wurde auf Version 6.06 aktualisiert."}, d.Texte)
             End Using
+            Assert.False(f.FrontendAktualisieren.Enabled)
+            Assert.Equal("Fertig!", f.Abbrechen.Text)
         Finally
             Schliessen()
         End Try
+        ' Shortcuts, their paths in the registry
+        For Each art In {"Desktop", "Startmenu"}
+            Dim link As String = CStr(Registry.LocalMachine.OpenSubKey("SOFTWARE\LORDAVEX\KPPPTSQL").GetValue(art & "Link"))
+            Dim zeilen As String() = File.ReadAllLines(link)
+            Assert.Contains("TargetPath=" & AccessPfad, zeilen)
+            Assert.Contains("Arguments=""" & ordner & "\KPPPT.accde""", zeilen)
+        Next
         Assert.Equal("accde 6.06", File.ReadAllText(Path.Combine(ordner, "KPPPT.accde")))
         Assert.Equal("ico 6.06", File.ReadAllText(Path.Combine(ordner, "KPPPT.ico")))
         Assert.Equal("6.06", New INIDatei(Path.Combine(ordner, "KPPPT.ini")).WertLesen("KPPPT", "VersionFuerUpdate", "", 1024))
@@ -104,6 +114,8 @@ Public Class SetupTests
         Assert.Contains("Kopiere Datei KPPPT.ico abgeschlossen.", log)
         Assert.Contains("VersionFuerUpdate = 6.06 eingetragen.", log)
         Assert.Contains("Pfad von MS Access: " & AccessPfad, log)
+        Assert.Contains("Desktop-Verknüpfung wurde angelegt.", log)
+        Assert.Contains("Startmenu-Verknüpfung wurde angelegt.", log)
     End Sub
 
     <Theory>
