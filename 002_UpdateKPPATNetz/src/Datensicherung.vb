@@ -81,7 +81,7 @@ SichernFehler:
             Format(Date.Now.Hour, "00") & Format(Date.Now.Minute, "00") & Format(Date.Now.Second, "00")
         ' Sicherungsnamen vorschlagen
         KPPVorVersion.Text = "KPPPT_Sicherung_" & bakName
-        Hinweise.Text = "Bitte geben Sie den Ordner an, in dem eine Sicherungsdatei der & " & vbNewLine & _
+        Hinweise.Text = "Bitte geben Sie den Ordner an, in dem eine Sicherungsdatei der " & vbNewLine & _
             "SQL Server Datenbank " & gSQLDBNAme & "  gespeichert werden soll." & vbNewLine & _
             "Wählen Sie hierzu einen Ort aus, der von dem SQL Server aus erreichbar ist." & _
             "Insbesondere bei Memberservern der FI ist dies ausschließlich die lokale Festplatte C:"
