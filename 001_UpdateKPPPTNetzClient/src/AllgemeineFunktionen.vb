@@ -299,6 +299,11 @@ L5:
         Dim iFehlerVorher As Integer = gFehler
         Dim sQuelle As String = New FileInfo(Application.ExecutablePath).DirectoryName & gInstallationsOrdner
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Frontend wird auf Version " & gVersion & " aktualisiert...")
+        If gInstallPfad = "" Then
+            gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Kein Installationsordner bekannt, das Frontend wurde nicht aktualisiert.")
+            MsgBox(gDBText)
+            Exit Sub
+        End If
         If gKeineInidateiVorhanden Then
             Dim sServer As String = InputBox("Bitte geben Sie den SQL Server an, der die KPPPT-Datenbank enthält (SERVERNAME\INSTANZNAME):", "KPPPT Update")
             If sServer = "" Then

@@ -50,10 +50,24 @@ Public Class SetupTests
 
     <Fact>
     Public Sub J2_Frontend_nicht_registriert_Abbruch()
+        NeueVersion()
         Registrieren(Nothing)
         Dim f = Oeffnen(Sub(dialog) DirectCast(dialog, ProgrammNichtRegistriert).Abbruch.PerformClick())
-        Schliessen()
-        Assert.Contains("Frontendsuche wurde abgebrochen, die Anwendung kann daher nicht aktualisiert werden.", Protokoll())
+        Try
+            ' The update button then copies nothing into the working folder.
+            Using d As New Dialoge()
+                f.FrontendAktualisieren.PerformClick()
+                Assert.Equal({"Die Frontendsuche wurde abgebrochen, die Anwendung kann daher nicht aktualisiert werden."}, d.Texte)
+            End Using
+        Finally
+            Schliessen()
+        End Try
+        For Each datei In {"KPPPT.accde", "KPPPT.ico", "KPPPT.ini"}
+            Assert.False(File.Exists(Path.Combine(Environment.CurrentDirectory, datei)))
+        Next
+        Dim log As String = Protokoll()
+        Assert.Contains("Frontendsuche wurde abgebrochen, die Anwendung kann daher nicht aktualisiert werden.", log)
+        Assert.DoesNotContain("Kopiere Datei", log)
     End Sub
 
     <Fact>
