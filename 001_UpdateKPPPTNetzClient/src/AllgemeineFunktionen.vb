@@ -125,6 +125,7 @@ Module AllgemeineFunktionen
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Kopiere Datei " & pWoher & pDatei & " nach " & pWohin & pDatei & "...")
         Dim sNach As String = pWohin & pDatei
         Dim sVon As String = pWoher & pDatei
+        RemoveWriteProtection(sNach)
         File.Copy(sVon, sNach, True)
         If Err.Number <> 0 Then
             gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Fehler beim Kopieren von Datei " & pDatei & " Fehler: " & Err.Number & " " & Err.Description)

@@ -97,6 +97,7 @@ Module AllgemeineFunktionen
         ZielDatei = pWohin & pDatei
         QuellDatei = pWoher & pDatei
 
+        RemoveWriteProtection(ZielDatei)
         File.Copy(QuellDatei, ZielDatei, True)
         If Err.Number <> 0 Then
             gLogW.WriteLine("[" & Date.Now.ToString() _
@@ -187,7 +188,7 @@ Module AllgemeineFunktionen
         gLogW.WriteLine("[" & Date.Now.ToString _
                & "]" & " Verbindung zum Server herstellen...")
 
-        sourceConnectionString1 = "Password=" & gSQLPasswort & ";User ID=" & gSQLUser & ";Initial Catalog=" & gSQLDBNAme & ";Data Source=" & gUrsprungsservername
+        sourceConnectionString1 = (New SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .InitialCatalog = gSQLDBNAme, .DataSource = gUrsprungsservername}).ConnectionString
 
         SQLServer1.ConnectionString = sourceConnectionString1
         SQLServer1.Open()
@@ -242,7 +243,7 @@ Module AllgemeineFunktionen
         gLogW.WriteLine("[" & Date.Now.ToString _
                & "]" & " Verbindung zum Server herstellen...")
 
-        sourceConnectionString2 = "Password=" & gSQLPasswort & ";User ID=" & gSQLUser & ";Initial Catalog=" & gSQLDBNAme & ";Data Source=" & gUrsprungsservername
+        sourceConnectionString2 = (New SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .InitialCatalog = gSQLDBNAme, .DataSource = gUrsprungsservername}).ConnectionString
         SQLServer2.ConnectionString = sourceConnectionString2
         SQLServer2.Open()
         If Err.Number <> 0 Then
@@ -266,6 +267,7 @@ Module AllgemeineFunktionen
                 gLogW.WriteLine("[" & Date.Now.ToString _
                     & "] Version konnte nicht ausgelesen werden. Fehler: " & Err.Number & " " & Err.Description)
                 Err.Clear()
+                Pruefe_Version = "Version fehlt"
             Else
                 If Pruefe_Version <> "" Then
                     gLogW.WriteLine("[" & Date.Now.ToString _
@@ -416,7 +418,7 @@ Module AllgemeineFunktionen
         'Verbindung zum Server herstellen
 
         On Error Resume Next
-        sourceConnectionString1 = "Password=" & gSQLPasswort & ";User ID=" & gSQLUser & ";Data Source=" & pServermitPort & ";Initial Catalog=" & gSQLDBNAme
+        sourceConnectionString1 = (New SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .DataSource = pServermitPort, .InitialCatalog = gSQLDBNAme}).ConnectionString
         SQLServer1.ConnectionString = sourceConnectionString1
         SQLServer1.Open()
         If Err.Number = 0 Then

@@ -7,16 +7,17 @@ Public Class Datensicherung
         Dim source As String
 
         ' Verbindung zum SQL Server aufbauen
-        source = "Password=" & gSQLPasswort & ";" & _
-                   "User ID=" & gSQLUser & ";" & _
-                   "Initial Catalog=" & gSQLDBNAme & ";" & _
-                   "Data Source=" & gUrsprungsservername
+        source = (New SqlClient.SqlConnectionStringBuilder With {.Password = gSQLPasswort, _
+                   .UserID = gSQLUser, _
+                   .InitialCatalog = gSQLDBNAme, _
+                   .DataSource = gUrsprungsservername}).ConnectionString
         gLogW.WriteLine("[" & Date.Now.ToString & "] Verbindung zum Server herstellen...")
         cnSicherung.ConnectionString = source
         cnSicherung.Open()
 
         If Datenpfad.Text = "" Then
             MsgBox("Bitte geben Sie den Sicherungspfad an.")
+            cnSicherung.Close()
             Datenpfad.Focus()
             Exit Sub
         End If
@@ -32,14 +33,16 @@ Public Class Datensicherung
         ' is written inside it.
         strDatenpfad = Datenpfad.Text & KPPVorVersion.Text & "\"
         PruefeOrdner(strDatenpfad, "Sicherungsordner")
-        ' From here on, any runtime error jumps to SichernFehler, which leaves the form open so
-        ' the user can pick another folder.
+        ' From here on, any runtime error jumps to SichernFehler, which closes the connection and
+        ' leaves the form open so the user can pick another folder.
         On Error GoTo SichernFehler
 
         gLogW.WriteLine("[" & Date.Now.ToString & "] KPPPT-Backend wird gesichert...")
         Me.Cursor = Cursors.WaitCursor
         cmd.Connection = cnSicherung
         cmd.CommandType = CommandType.Text
+        ' A backup takes as long as the database needs, so the command has no time limit.
+        cmd.CommandTimeout = 0
         ' BACKUP DATABASE accepts both the database name and the target file as variables, so
         ' neither is pasted into the SQL text. The path is resolved by the SQL Server service on
         ' its own machine, which is why the hint asks for a location the server can reach.
@@ -57,8 +60,10 @@ Public Class Datensicherung
         Exit Sub
 
 SichernFehler:
+        Me.Cursor = Cursors.Default
         MsgBox("Die Sicherung des Backends war nicht erfolgreich. Bitte kontrollieren Sie das Installationsprotokoll")
         gLogW.WriteLine("[" & Date.Now.ToString & "] KPPPT-Backend-Sicherung fehlerhaft." & Err.Number & " " & Err.Description)
+        cnSicherung.Close()
     End Sub
 
 

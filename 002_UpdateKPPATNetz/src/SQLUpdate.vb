@@ -20,10 +20,10 @@ Module SQLUpdate
         Select Case strVersion
             ' Values like "5.4" are padded to two decimals because Right(…, 2) below needs two
             ' digits. Without this, "5.4" would yield ".4".
-            Case "4.20"
-                strVersion = "4.2"
-            Case "4.30"
-                strVersion = "4.3"
+            Case "4.2"
+                strVersion = "4.20"
+            Case "4.3"
+                strVersion = "4.30"
             Case "5.2"
                 strVersion = "5.20"
             Case "5.3"

@@ -94,7 +94,7 @@ Public Class Setup
         gLogW.WriteLine("[" & Date.Now.ToString & "] Testverbindung zum Server herstellen...")
         ' Uses only the globals, so gSQLPasswort, gSQLUser, gSQLDBNAme and gUrsprungsservername
         ' must be set before calling.
-        strVerbindung = "Password=" & gSQLPasswort & ";" & "User ID=" & gSQLUser & ";" & "Database=" & gSQLDBNAme & ";" & "Data Source=" & gUrsprungsservername
+        strVerbindung = (New System.Data.SqlClient.SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .InitialCatalog = gSQLDBNAme, .DataSource = gUrsprungsservername}).ConnectionString
 
         cnn.ConnectionString = strVerbindung
         cnn.Open()

@@ -12,6 +12,25 @@ Friend Module Datenbank
         End Using
     End Sub
 
+    Friend Sub Ausfuehren(sql As String)
+        Using c As New SqlClient.SqlConnection(Verbindung), cmd As New SqlClient.SqlCommand(sql, c)
+            c.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    ' Locks dbo._tabVersion, which the backup reads, for that many milliseconds: a long backup.
+    Friend Function Sperren(ms As Integer) As Task
+        Dim c As New SqlClient.SqlConnection(Verbindung)
+        c.Open()
+        Call New SqlClient.SqlCommand("BEGIN; LOCK TABLE dbo._tabVersion IN ACCESS EXCLUSIVE MODE", c).ExecuteNonQuery()
+        Return Task.Delay(ms).ContinueWith(Sub(t)
+                                               Using c
+                                                   Call New SqlClient.SqlCommand("COMMIT", c).ExecuteNonQuery()
+                                               End Using
+                                           End Sub)
+    End Function
+
     Friend Function VersionLesen() As String
         Using c As New SqlClient.SqlConnection(Verbindung), cmd As New SqlClient.SqlCommand("SELECT DBVersion FROM dbo._tabVersion", c)
             c.Open()

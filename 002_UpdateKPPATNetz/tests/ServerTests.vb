@@ -4,8 +4,10 @@ Public Class ServerTests
     <Theory>
     <InlineData("6.05", "2. Die KPPPT-Datenbank muss von Version 6.05 auf Version 6.06 aktualisiert werden.", True)>
     <InlineData("6.06", "2. Die KPPPT-Datenbank ist bereits aktuell", False)>
+    <InlineData(Nothing, "2. Die KPPPT-Datenbank hat eine höhere Version als 6.06. Bitte informieren Sie Ihren Systemadministrator.", False)>
     Public Sub K3_Weiter_verbindet_ueber_Port_und_zeigt_Versionsstand(version As String, info As String, update As Boolean)
-        VersionSetzen(version)
+        ' Without a version, the version table cannot be read.
+        If version Is Nothing Then Ausfuehren("ALTER TABLE dbo._tabVersion RENAME TO _tabVersion_weg") Else VersionSetzen(version)
         Dim f = Oeffnen()
         Try
             Using d As New Dialoge()
@@ -18,6 +20,7 @@ Public Class ServerTests
             Assert.Equal(info, f.UpdateInfo.Text)
         Finally
             Schliessen()
+            If version Is Nothing Then Ausfuehren("ALTER TABLE dbo._tabVersion_weg RENAME TO _tabVersion")
         End Try
     End Sub
 
@@ -37,9 +40,10 @@ Public Class ServerTests
     End Sub
 
     <Theory>
-    <InlineData(True, "Die Sicherung der Altdaten war erfolgreich.")>
-    <InlineData(False, "Bitte geben Sie den Sicherungspfad an.")>
-    Public Sub K4_Datensicherung_schreibt_Sicherung_in_Ordner(mitOrdner As Boolean, meldung As String)
+    <InlineData(True, "Die Sicherung der Altdaten war erfolgreich.", 0)>
+    <InlineData(False, "Bitte geben Sie den Sicherungspfad an.", 0)>
+    <InlineData(True, "Die Sicherung der Altdaten war erfolgreich.", 33000)>
+    Public Sub K4_Datensicherung_schreibt_Sicherung_in_Ordner(mitOrdner As Boolean, meldung As String, dauer As Integer)
         VersionSetzen("6.05")
         Dim ordner As String = Path.Combine(Path.GetTempPath(), "kppsich_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(ordner)
@@ -50,7 +54,10 @@ Public Class ServerTests
                 f.Sicherung.PerformClick()
                 Dim s = UpdateKPPAT_Netz.My.MyProject.Forms.Datensicherung
                 s.Datenpfad.Text = If(mitOrdner, ordner, "")
+                ' A backup that takes longer than a command's usual 30 seconds.
+                Dim sperre As Task = If(dauer > 0, Sperren(dauer), Task.CompletedTask)
                 s.Sicherung.PerformClick()
+                sperre.Wait()
                 Assert.Equal({meldung}, d.Texte)
                 If Not s.IsDisposed Then s.Close()
             End Using
