@@ -185,6 +185,7 @@ Module AllgemeineFunktionen
             ' If the key exists but has no InstallLocation value, GetValue returns Nothing, and
             ' Nothing = "" is True below, so this counts as an aborted search.
             gInstallPfad = CheckClientRegKey.GetValue("InstallLocation")
+            CheckClientRegKey.Close()
         Else
             ProgrammNichtRegistriert.ShowDialog()
         End If
@@ -284,12 +285,14 @@ Module AllgemeineFunktionen
         ' The stored link path is read back below only for the log.
         objFolder.SetStringValue(HKEY_LOCAL_MACHINE, gRegKeyPath, pWas & "Link", sOpts & "\KPP Prüfungstool SQL.lnk")
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Eintrag in Registry für " & pWas & "Link: " & CheckClientRegKey.GetValue(pWas & "Link"))
+        CheckClientRegKey.Close()
         RefreshDesktop()
         Exit Function
 L5:
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] " & pWas & "-Verknüpfung konnte nicht angelegt werden, Fehler: " & Err.Number & " " & Err.Description)
         gFehler += 1
         VerknuepfungenAnlegen = 2
+        CheckClientRegKey?.Close()
         Exit Function
     End Function
     ''' <summary>
