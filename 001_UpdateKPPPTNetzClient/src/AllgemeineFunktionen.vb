@@ -6,7 +6,7 @@ Module AllgemeineFunktionen
     Public gLogdatei, gInstallPfad, gAccessPfad As String
     Public gLogFS As FileStream
     Public gLogW As StreamWriter
-    Public gSQLUser, gSQLDBNAme, gSQLPasswort, gUrsprungsServer, gUrsprungsServername, gUrsprungsOLEDB, gUrsprungsODBC, gUrsprungsVersion, gUrsprungsVersionClient, gClientText, gServerText, gDBText As String
+    Public gSQLUser, gSQLDBName, gSQLPasswort, gUrsprungsServer, gUrsprungsServername, gUrsprungsOLEDB, gUrsprungsODBC, gUrsprungsVersion, gUrsprungsVersionClient, gClientText, gServerText, gDBText As String
     Public gFehler As Integer
     ''' <summary>
     ''' The leading and trailing backslashes allow direct concatenation between a base path and a
@@ -212,7 +212,7 @@ Module AllgemeineFunktionen
                 gUrsprungsVersionClient = objINIFile.WertLesen("KPPPT", "VersionFuerUpdate", "", 1024)
                 ' Verbindungsdaten der KPPPT-Datenbank für die Datensicherung
                 gUrsprungsServername = objINIFile.WertLesen("KPPPT", "Server", "", 1024)
-                gSQLDBNAme = objINIFile.WertLesen("KPPPT", "Datenbank", "", 1024)
+                gSQLDBName = objINIFile.WertLesen("KPPPT", "Datenbank", "", 1024)
                 gSQLUser = objINIFile.WertLesen("KPPPT", "Benutzer", "", 1024)
                 gSQLPasswort = objINIFile.WertLesen("KPPPT", "Passwort", "", 1024)
                 ' An empty or missing entry is replaced by fixed text, which the next check

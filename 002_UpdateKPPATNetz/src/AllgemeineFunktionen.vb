@@ -20,7 +20,7 @@ Module AllgemeineFunktionen
     Public gLogFS As FileStream
     Public gLogW As StreamWriter
     Public gSQLUser As String
-	Public gSQLDBNAme As String
+	Public gSQLDBName As String
 	    Public gUrsprungsservername As String
     Public gUrsprungsVersion As String
     Public gSQLPasswort As String
@@ -39,9 +39,9 @@ Module AllgemeineFunktionen
 
 #End Region
     Sub LogDatei_Bereitstellen()
-        Dim reverse As String = DateTime.Today.Day & DateTime.Today.Month & DateTime.Today.Year & "_" & DateTime.Now.Hour.ToString & DateTime.Now.Minute.ToString & DateTime.Now.Second.ToString
+        Dim Zeitstempel As String = DateTime.Today.Day & DateTime.Today.Month & DateTime.Today.Year & "_" & DateTime.Now.Hour.ToString & DateTime.Now.Minute.ToString & DateTime.Now.Second.ToString
 
-        gLogdatei = Environment.GetEnvironmentVariable("Tmp") & "\KPPPTUpdateLog_" & reverse & ".txt"
+        gLogdatei = Environment.GetEnvironmentVariable("Tmp") & "\KPPPTUpdateLog_" & Zeitstempel & ".txt"
         gLogFS = New FileStream(gLogdatei, FileMode.OpenOrCreate, FileAccess.Write)
         gLogW = New StreamWriter(gLogFS)
         gLogW.AutoFlush = True
@@ -146,7 +146,6 @@ Module AllgemeineFunktionen
 
     Sub System_pruefen()
 
-        Dim gInstOrdner As String
         gLogW.WriteLine("[" & DateTime.Now.ToString & "] " &
             "Systemprüfung...")
 
@@ -161,8 +160,6 @@ Module AllgemeineFunktionen
         Setup.Show()
         System.Windows.Forms.Application.DoEvents()
         Setup.Enabled = False
-
-        gInstOrdner = New FileInfo(Application.ExecutablePath).DirectoryName & "\"
 
 		
         'Prüfen, ob SQL Server mit KPPPT vorhanden ist und welche Version die Datenbank hat
@@ -188,7 +185,7 @@ Module AllgemeineFunktionen
         gLogW.WriteLine("[" & Date.Now.ToString _
                & "]" & " Verbindung zum Server herstellen...")
 
-        sourceConnectionString1 = (New SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .InitialCatalog = gSQLDBNAme, .DataSource = gUrsprungsservername}).ConnectionString
+        sourceConnectionString1 = (New SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .InitialCatalog = gSQLDBName, .DataSource = gUrsprungsservername}).ConnectionString
 
         SQLServer1.ConnectionString = sourceConnectionString1
         SQLServer1.Open()
@@ -243,7 +240,7 @@ Module AllgemeineFunktionen
         gLogW.WriteLine("[" & Date.Now.ToString _
                & "]" & " Verbindung zum Server herstellen...")
 
-        sourceConnectionString2 = (New SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .InitialCatalog = gSQLDBNAme, .DataSource = gUrsprungsservername}).ConnectionString
+        sourceConnectionString2 = (New SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .InitialCatalog = gSQLDBName, .DataSource = gUrsprungsservername}).ConnectionString
         SQLServer2.ConnectionString = sourceConnectionString2
         SQLServer2.Open()
         If Err.Number <> 0 Then
@@ -298,7 +295,7 @@ Module AllgemeineFunktionen
         gAlleServer = ""
         Setup.MeineServer.Items.Clear()
         For Each row As DataRow In table.Rows
-            If My.Computer.Name.ToString = row(0).ToString Then
+            If My.Computer.Name = row(0).ToString Then
                 Err.Clear()
                 If row(1).ToString <> "" Then
                     StoredInstance = row(0).ToString & "\" & row(1).ToString
@@ -418,7 +415,7 @@ Module AllgemeineFunktionen
         'Verbindung zum Server herstellen
 
         On Error Resume Next
-        sourceConnectionString1 = (New SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .DataSource = pServermitPort, .InitialCatalog = gSQLDBNAme}).ConnectionString
+        sourceConnectionString1 = (New SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .DataSource = pServermitPort, .InitialCatalog = gSQLDBName}).ConnectionString
         SQLServer1.ConnectionString = sourceConnectionString1
         SQLServer1.Open()
         If Err.Number = 0 Then

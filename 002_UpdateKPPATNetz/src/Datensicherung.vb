@@ -9,7 +9,7 @@ Public Class Datensicherung
         ' Verbindung zum SQL Server aufbauen
         source = (New SqlClient.SqlConnectionStringBuilder With {.Password = gSQLPasswort, _
                    .UserID = gSQLUser, _
-                   .InitialCatalog = gSQLDBNAme, _
+                   .InitialCatalog = gSQLDBName, _
                    .DataSource = gUrsprungsservername}).ConnectionString
         gLogW.WriteLine("[" & Date.Now.ToString & "] Verbindung zum Server herstellen...")
         cnSicherung.ConnectionString = source
@@ -47,7 +47,7 @@ Public Class Datensicherung
         ' neither is pasted into the SQL text. The path is resolved by the SQL Server service on
         ' its own machine, which is why the hint asks for a location the server can reach.
         cmd.CommandText = "BACKUP DATABASE @DbName TO DISK = @Pfad"
-        cmd.Parameters.AddWithValue("@DbName", gSQLDBNAme)
+        cmd.Parameters.AddWithValue("@DbName", gSQLDBName)
         cmd.Parameters.AddWithValue("@Pfad", strDatenpfad & "KPPPT.bak")
         cmd.ExecuteNonQuery()
         Me.Cursor = Cursors.Default
@@ -87,7 +87,7 @@ SichernFehler:
         ' Sicherungsnamen vorschlagen
         KPPVorVersion.Text = "KPPPT_Sicherung_" & bakName
         Hinweise.Text = "Bitte geben Sie den Ordner an, in dem eine Sicherungsdatei der " & vbNewLine & _
-            "SQL Server Datenbank " & gSQLDBNAme & "  gespeichert werden soll." & vbNewLine & _
+            "SQL Server Datenbank " & gSQLDBName & "  gespeichert werden soll." & vbNewLine & _
             "Wählen Sie hierzu einen Ort aus, der von dem SQL Server aus erreichbar ist." & _
             "Insbesondere bei Memberservern der FI ist dies ausschließlich die lokale Festplatte C:"
     End Sub

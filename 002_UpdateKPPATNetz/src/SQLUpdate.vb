@@ -1,6 +1,6 @@
 Module SQLUpdate
     Public Sub ServerUpdate()
-        Dim strFolder As String = (New System.IO.FileInfo(Application.ExecutablePath)).DirectoryName & "\KPPPT606\" 'Bis auf Weiteres wird die Version mitgeliefert!
+        Dim strFolder As String = (New System.IO.FileInfo(Application.ExecutablePath)).DirectoryName & gInstallationsOrdner 'Bis auf Weiteres wird die Version mitgeliefert!
         Dim strUpdateSQLFile As String = """" & strFolder & "dbo.UpdateXXX.sql" & """"
         Dim strUpdateScript As String       ' Dateiname, um Prüfung durchzuführen
         Dim strShell As String              ' Auszuführendes Shell-Kommando
@@ -35,7 +35,7 @@ Module SQLUpdate
         ' Joins the major digit and the last two characters. For example, "5.40" becomes "5" &
         ' "40", which is 540, and the loop then starts at 541.
         Dim intVersion As Integer = CInt(Left(strVersion, 1) & Right(strVersion, 2))
-        For lngLoopIndex = intVersion + 1 To 606    ' Aktuell wird max. bis zur letzten ausgelieferten Version aktualisiert.
+        For lngLoopIndex = intVersion + 1 To gAktuelleVersionInt    ' Aktuell wird max. bis zur letzten ausgelieferten Version aktualisiert.
             ' Rebuilt on each pass because the previous Replace already consumed the XXX
             ' placeholder.
             strUpdateSQLFile = """" & strFolder & "dbo.UpdateXXX.sql" & """"
@@ -48,7 +48,7 @@ Module SQLUpdate
                     " -S " & strDelimiter & gUrsprungsservername & strDelimiter & _
                     " -U " & strDelimiter & gSQLUser & strDelimiter & _
                     " -P " & strDelimiter & gSQLPasswort & strDelimiter & _
-                    " -d " & strDelimiter & gSQLDBNAme & strDelimiter
+                    " -d " & strDelimiter & gSQLDBName & strDelimiter
                 ' Masks the quoted -P argument so the password never reaches the log.
                 gLogW.WriteLine("[" & Date.Now.ToString & "] SQL-Update-Befehl: " & _
                     Replace(strBefehl, " -P " & strDelimiter & gSQLPasswort & strDelimiter, " -P " & strDelimiter & "*****" & strDelimiter))
@@ -68,7 +68,7 @@ Module SQLUpdate
         Next
         ' Only a final version of 6.06 disables the KPPDB button. Otherwise it stays enabled so
         ' the update can be retried.
-        If Pruefe_Version() = "6.06" Then
+        If Pruefe_Version() = gVersion Then
             MsgBox("Die KPPPT-Datenbank wurde auf Version 6.06 aktualisiert.")
             ' Erst jetzt kann ich die DB als installiert bezeichnen!
             My.Forms.Setup.KPPDB.Enabled = False

@@ -60,10 +60,10 @@ Public Class Setup
             Eingabepruefung = False
         Else
 
-            gSQLDBNAme = DBName.Text
+            gSQLDBName = DBName.Text
             gSQLUser = DBBenutzer.Text
             gSQLPasswort = DBPasswort.Text
-            gServer = MeineServer.Text.ToString
+            gServer = MeineServer.Text
             ' Port is appended with a comma, e.g. "SRV\INST" and "1433" give "SRV\INST,1433".
             If Len(Portnummer.Text) <> 0 Then gServer = gServer & "," & Portnummer.Text
             ' Verbindung_pruefen builds its Data Source from gUrsprungsservername, so this must be
@@ -92,9 +92,9 @@ Public Class Setup
         Dim strVerbindung As String
 
         gLogW.WriteLine("[" & Date.Now.ToString & "] Testverbindung zum Server herstellen...")
-        ' Uses only the globals, so gSQLPasswort, gSQLUser, gSQLDBNAme and gUrsprungsservername
+        ' Uses only the globals, so gSQLPasswort, gSQLUser, gSQLDBName and gUrsprungsservername
         ' must be set before calling.
-        strVerbindung = (New System.Data.SqlClient.SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .InitialCatalog = gSQLDBNAme, .DataSource = gUrsprungsservername}).ConnectionString
+        strVerbindung = (New System.Data.SqlClient.SqlConnectionStringBuilder With {.Password = gSQLPasswort, .UserID = gSQLUser, .InitialCatalog = gSQLDBName, .DataSource = gUrsprungsservername}).ConnectionString
 
         cnn.ConnectionString = strVerbindung
         cnn.Open()
@@ -163,7 +163,7 @@ Public Class Setup
             DBPasswort.Focus()
         Else
 
-            gSQLDBNAme = DBName.Text
+            gSQLDBName = DBName.Text
             gSQLPasswort = DBPasswort.Text
             gSQLUser = DBBenutzer.Text
             Cursor = Cursors.WaitCursor
