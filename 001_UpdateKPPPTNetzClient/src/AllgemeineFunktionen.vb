@@ -1,4 +1,4 @@
-Imports Desktop_aktualisieren.WinApi
+Imports UpdateKPPPT_Netz_Client.Desktop_aktualisieren.WinApi
 Imports Microsoft.Win32
 Imports System.IO
 Module AllgemeineFunktionen
@@ -170,8 +170,6 @@ Module AllgemeineFunktionen
         Setup.Show()
         Application.DoEvents()
         Setup.Enabled = False
-        Dim oFile As New System.IO.FileInfo(System.Windows.Forms.Application.ExecutablePath)
-        Dim strLocation As String = oFile.DirectoryName & "\"
         FrontendAuslesen()
         Setup.Starttext.Text = "Hinweise zum Update:"
         Setup.Cursor = Cursors.Default
@@ -244,34 +242,35 @@ Module AllgemeineFunktionen
         End If
     End Sub
     ''' <summary>
-    ''' Returns 0 on success and 2 on any failure. Every error jumps to L5 and increases gFehler.
+    ''' Returns 0 on success and 2 on any failure. Every error jumps to VerknuepfungFehler and
+    ''' increases gFehler.
     ''' </summary>
     Public Function VerknuepfungenAnlegen(pWas As String) As Integer
-        On Error GoTo L5
+        On Error GoTo VerknuepfungFehler
         Dim CheckClientRegKey As RegistryKey = Registry.LocalMachine.OpenSubKey(gRegKeyPath)
         VerknuepfungenAnlegen = 0
-        On Error GoTo L5
+        On Error GoTo VerknuepfungFehler
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Frontendsuche...")
         Dim sVon As String = gInstallPfad & "KPPPT.accde"
-        Dim sOpts As String, objFolder, objShell As Object
+        Dim sLinkOrdner As String, objRegistry, objShell As Object
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] " & pWas & "-Verknüpfung anlegen...")
         ' WMI StdRegProv writes the HKLM value further down, together with HKEY_LOCAL_MACHINE
         ' (&H80000002) as its hive handle.
-        objFolder = GetObject("winmgmts:{impersonationLevel=impersonate}!\\.\root\default:StdRegProv")
+        objRegistry = GetObject("winmgmts:{impersonationLevel=impersonate}!\\.\root\default:StdRegProv")
         objShell = CreateObject("WScript.Shell")
         Select Case pWas
             Case "Desktop"
-                sOpts = objShell.SpecialFolders("AllUsersDesktop").ToString
+                sLinkOrdner = objShell.SpecialFolders("AllUsersDesktop").ToString
             Case "UserDesktop"
-                sOpts = objShell.SpecialFolders("Desktop").ToString
+                sLinkOrdner = objShell.SpecialFolders("Desktop").ToString
             Case "Startmenu"
-                sOpts = objShell.SpecialFolders("AllUsersStartmenu").ToString
+                sLinkOrdner = objShell.SpecialFolders("AllUsersStartmenu").ToString
             Case "UserStartmenu"
-                sOpts = objShell.SpecialFolders("Startmenu").ToString
+                sLinkOrdner = objShell.SpecialFolders("Startmenu").ToString
             Case Else
-                sOpts = ""
+                sLinkOrdner = ""
         End Select
-        Dim objShortcut As Object = objShell.CreateShortcut(sOpts & "\KPP Prüfungstool SQL.lnk")
+        Dim objShortcut As Object = objShell.CreateShortcut(sLinkOrdner & "\KPP Prüfungstool SQL.lnk")
         ' gAccessPfad must already hold the Access executable, because the shortcut launches
         ' Access with the front end as its argument.
         objShortcut.TargetPath = gAccessPfad
@@ -283,12 +282,12 @@ Module AllgemeineFunktionen
         objShortcut.Save()
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] " & pWas & "-Verknüpfung wurde angelegt.")
         ' The stored link path is read back below only for the log.
-        objFolder.SetStringValue(HKEY_LOCAL_MACHINE, gRegKeyPath, pWas & "Link", sOpts & "\KPP Prüfungstool SQL.lnk")
+        objRegistry.SetStringValue(HKEY_LOCAL_MACHINE, gRegKeyPath, pWas & "Link", sLinkOrdner & "\KPP Prüfungstool SQL.lnk")
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] Eintrag in Registry für " & pWas & "Link: " & CheckClientRegKey.GetValue(pWas & "Link"))
         CheckClientRegKey.Close()
         RefreshDesktop()
         Exit Function
-L5:
+VerknuepfungFehler:
         gLogW.WriteLine("[" & System.DateTime.Now.ToString & "] " & pWas & "-Verknüpfung konnte nicht angelegt werden, Fehler: " & Err.Number & " " & Err.Description)
         gFehler += 1
         VerknuepfungenAnlegen = 2

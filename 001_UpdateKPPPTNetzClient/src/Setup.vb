@@ -6,7 +6,7 @@ Public Class Setup
     Dim strSetupPfad As String
     Dim strSetup As String
 
-    Private Sub KPPAT_Installation_Click(sender As System.Object, e As System.EventArgs) Handles FrontendAktualisieren.Click
+    Private Sub FrontendAktualisieren_Click(sender As System.Object, e As System.EventArgs) Handles FrontendAktualisieren.Click
         ProgrammUpdate()
     End Sub
 
